@@ -31,7 +31,7 @@ Public Class Form1
         End If
 
         If tmp_bg_url = "" Then
-            tmp_bg_url = local_baners_dir + "\" + file_name_of(baners(1, ban_id))
+            tmp_bg_url = System.IO.Path.Combine(local_baners_dir, file_name_of(baners(1, ban_id)))
         End If
         PictureBox1.BackgroundImage = New System.Drawing.Bitmap(tmp_bg_url)
         Timer1.Interval = CInt(baners(3, ban_id)) * 1000
