@@ -87,6 +87,10 @@ Public Class Form1
         Dim p As New Process
         p.StartInfo.FileName = cmd
         p.StartInfo.Arguments = " "
+        If Environment.OSVersion.Platform = PlatformID.Unix AndAlso (LCase(cmd) Like "http://*" OrElse LCase(cmd) Like "https://*") Then
+            p.StartInfo.FileName = "xdg-open"
+            p.StartInfo.Arguments = cmd
+        End If
         p.Start()
     End Sub
 
