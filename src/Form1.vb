@@ -122,7 +122,9 @@ Public Class Form1
         Dim myBinaryReader As System.IO.BinaryReader
         myBinaryReader = New System.IO.BinaryReader(myFileStream)
 
-        myFileBytes = myBinaryReader.ReadBytes(1000000)
+        Dim myMemoryStream As New System.IO.MemoryStream
+        myFileStream.CopyTo(myMemoryStream)
+        myFileBytes = myMemoryStream.ToArray()
 
         myFileStream.Close()
         myBinaryReader.Close()
@@ -140,6 +142,7 @@ Public Class Form1
         On Error GoTo 0
         Exit Function
 err_exit:
+        If myWebResponse IsNot Nothing Then myWebResponse.Close()
         get_file = ""
     End Function
 
