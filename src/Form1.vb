@@ -119,15 +119,11 @@ Public Class Form1
 
         myFileStream = myWebResponse.GetResponseStream()
 
-        Dim myBinaryReader As System.IO.BinaryReader
-        myBinaryReader = New System.IO.BinaryReader(myFileStream)
-
         Dim myMemoryStream As New System.IO.MemoryStream
         myFileStream.CopyTo(myMemoryStream)
         myFileBytes = myMemoryStream.ToArray()
 
         myFileStream.Close()
-        myBinaryReader.Close()
 
         If myFileBytes.Count = 0 Then
             get_file = ""
